@@ -1,0 +1,64 @@
+namespace dorriVia.WebSites.PanelBar.Examples.Lite
+{
+	using System;
+	using System.ComponentModel;
+	using System.Drawing;
+	using System.Web;
+	using System.Web.SessionState;
+	using System.Web.UI;
+	using System.Web.UI.WebControls;
+	using System.Web.UI.HtmlControls;
+
+	public partial class Example2 : System.Web.UI.Page
+	{
+		private void Page_Load(object sender, System.EventArgs e)
+		{
+			// MapPath resolves against this page's folder, so Example2.xml must sit beside the
+			// page.
+			panelBar2.SourceXML=Server.MapPath("Example2.xml");
+			// Header and menu border share one colour so the border blends with the header.
+			panelBar2.HeaderBackColor=ColorTranslator.FromHtml("#40401D");
+			panelBar2.MenuBorderColor=ColorTranslator.FromHtml("#40401D");
+			panelBar2.HeaderColor=Color.FromName("White");
+			panelBar2.HeaderFont.Name="MS Sans Serif";
+			panelBar2.HeaderFont.Bold=true;
+			panelBar2.HeaderFont.Size=FontUnit.Point(10);
+
+			panelBar2.ItemPadding="3px";
+			panelBar2.ItemBackColor=Color.FromName("White");
+			panelBar2.ItemBackColorOver=ColorTranslator.FromHtml("#AAAAAA");
+			panelBar2.ItemColor=Color.FromName("Black");
+			panelBar2.ItemFont.Bold=false;
+			panelBar2.ItemFont.Name="MS Sans Serif";
+			// At 100% the items fill the 120-pixel bar width set below.
+			panelBar2.ItemWidth=Unit.Percentage(100);
+
+			panelBar2.Width=Unit.Pixel(120);
+		}
+
+
+		#region Web Form Designer generated code
+		/// <summary>
+		/// Attaches Page_Load to Load before base.OnInit raises Init, so the handler is in place
+		/// before the Load stage.
+		/// </summary>
+		override protected void OnInit(EventArgs e)
+		{
+			//
+			// CODEGEN: This call is required by the ASP.NET Web Form Designer.
+			//
+			InitializeComponent();
+			base.OnInit(e);
+		}
+		
+		/// <summary>
+		/// Required method for Designer support - do not modify
+		/// the contents of this method with the code editor.
+		/// </summary>
+		private void InitializeComponent()
+		{    
+			this.Load += new System.EventHandler(this.Page_Load);
+		}
+		#endregion
+	}
+}
