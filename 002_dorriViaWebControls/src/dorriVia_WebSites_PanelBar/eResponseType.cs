@@ -12,7 +12,7 @@ namespace dorriVia.WebControls.dorriVia_WebSites_PanelBar {
     /// licensing service.
     /// </summary>
     [System.Xml.Serialization.XmlTypeAttribute(Namespace="http://www.panelbar.example")]
-    internal enum eResponseType {
+    public enum eResponseType {
 
         Valid,
 
