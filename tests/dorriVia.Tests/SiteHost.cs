@@ -36,6 +36,7 @@ namespace dorriVia.Tests
 				try { new WebClient().DownloadString(BaseUrl + "Web.config"); }
 				catch(WebException e) when (e.Response != null && ((HttpWebResponse)e.Response).StatusCode != HttpStatusCode.BadGateway) { return; }
 				catch(WebException) when (i < 120) { Thread.Sleep(500); }
+				catch { Dispose(); throw; }
 			}
 		}
 
