@@ -1,0 +1,7 @@
+namespace dorriVia.WebSites.PanelBar.Examples.Lite
+{
+	public partial class Example2
+	{
+		protected global::dorriVia.WebControls.PanelBarLite panelBar2;
+	}
+}

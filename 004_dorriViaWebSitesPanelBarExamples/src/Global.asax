@@ -1,0 +1,1 @@
+<%@ Application Inherits="dorriVia.WebSites.PanelBar.Examples.Lite.Global" %>
