@@ -287,6 +287,9 @@ namespace dorriVia.WebControls
 		private int GenerateHtml(HtmlTextWriter output)
 		{
 			string id = this.ClientID;
+			string HeaderStyle = "cursor: pointer; font-weight: bold;";
+			if(!HeaderBackColor.IsEmpty){ HeaderStyle += String.Format("background-color: {0};", Html(HeaderBackColor)); }
+			if(!HeaderColor.IsEmpty){ HeaderStyle += String.Format("color: {0};", Html(HeaderColor)); }
 			string GroupStyle = "display: block;";
 			if(!ItemBackColor.IsEmpty){ GroupStyle += String.Format("background-color: {0};", Html(ItemBackColor)); }
 			if(!MenuBorderColor.IsEmpty)
@@ -303,9 +306,9 @@ namespace dorriVia.WebControls
 				output.Write("<tr><td valign=\"top\" style=\"padding-bottom: 4px;\">");
 
 				// header
-				output.Write("<table id=\"{0}_Item{1}\" cellpadding=\"0\" cellspacing=\"0\" width=\"100%\" style=\"cursor: pointer; font-weight: bold; background-color: {2}; color: {3};\" " +
+				output.Write("<table id=\"{0}_Item{1}\" cellpadding=\"0\" cellspacing=\"0\" width=\"100%\" style=\"{2}\" " +
 					"onmouseover=\"{0}.onOver(this,{1});\" onmouseout=\"{0}.onOut(this,{1});\" onclick=\"return {0}.onClick({1});\"><tr>",
-					id, header, Html(HeaderBackColor), Html(HeaderColor));
+					id, header, HeaderStyle);
 				if(group.Image != null && group.Image != "")
 				{
 					output.Write("<td width=\"1\"><img border=\"0\" src=\"{0}\"></td>", HttpUtility.HtmlAttributeEncode(group.Image));
