@@ -101,9 +101,9 @@ namespace dorriVia.Examples.PanelBar.CSharp {
 				string[]					imageFiles				= System.IO.Directory.GetFiles(String.Format(this.Server.MapPath("~/Images/{0}"), num));
 
 				foreach(string file in imageFiles) {
-					// Drops everything up to the last backslash to keep the file name. For
-					// example, ...\Images\3\a.gif gives a.gif and the URL ~/Images/3/a.gif.
-					dt.Rows.Add(new object[] {String.Format("~/Images/{0}/", num) + file.Remove(0, file.LastIndexOf('\\') + 1), file.Remove(0, file.LastIndexOf('\\') + 1)});
+					// Drops everything up to the last directory separator to keep the file name. For
+					// example, .../Images/3/a.gif gives a.gif and the URL ~/Images/3/a.gif.
+					dt.Rows.Add(new object[] {String.Format("~/Images/{0}/", num) + file.Remove(0, file.LastIndexOf(System.IO.Path.DirectorySeparatorChar) + 1), file.Remove(0, file.LastIndexOf(System.IO.Path.DirectorySeparatorChar) + 1)});
 				}
 
 				this.dlImages.DataSource							= dt;
