@@ -104,10 +104,10 @@ Public Class _Default
         Dim str As String, pos As Integer
         ''get the image names
         For Each str In System.IO.Directory.GetFiles(Server.MapPath(String.Format("~/Images/{0}", num)))
-            ' Skips past "\num\" to the file name. For num 7, if "\7\" starts at position 20, pos
-            ' is 23 and Mid returns the name alone.
-            pos = InStr(str, "\" & CStr(num) & "\") + (Len(num.ToString) + 2)
-            dtImages.Rows.Add(New Object() {"images/" & CStr(num) & "/" & Mid(str, pos), Mid(str, pos)})
+            ' Skips past the separator, num and separator (as "/7/") to the file name. For num 7, if
+            ' "/7/" starts at position 20, pos is 23 and Mid returns the name alone.
+            pos = InStr(str, Path.DirectorySeparatorChar & CStr(num) & Path.DirectorySeparatorChar) + (Len(num.ToString) + 2)
+            dtImages.Rows.Add(New Object() {"Images/" & CStr(num) & "/" & Mid(str, pos), Mid(str, pos)})
             ' Binding runs once per file, so an empty folder leaves the list unbound and as it
             ' was.
             dlImages.DataSource = dtImages

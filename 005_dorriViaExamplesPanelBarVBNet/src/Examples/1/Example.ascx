@@ -1,0 +1,3 @@
+<%@ Control Inherits="dorriVia.Examples.PanelBar.VBNet.Example_1" AutoEventWireup="false" %>
+<%@ Register TagPrefix="dratedex" Namespace="dorriVia.WebControls" Assembly="dorriVia.WebControls" %>
+<dratedex:PanelBar id="panelbar1" runat="server" Width="180px" Font-Names="Verdana" Font-Size="8pt" />

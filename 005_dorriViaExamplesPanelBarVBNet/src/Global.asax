@@ -1,0 +1,1 @@
+<%@ Application Inherits="dorriVia.Examples.PanelBar.VBNet.Global" %>
