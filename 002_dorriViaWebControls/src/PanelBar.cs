@@ -290,7 +290,7 @@ namespace dorriVia.WebControls
 			string HeaderStyle = "cursor: pointer; font-weight: bold;";
 			if(!HeaderBackColor.IsEmpty){ HeaderStyle += String.Format("background-color: {0};", Html(HeaderBackColor)); }
 			if(!HeaderColor.IsEmpty){ HeaderStyle += String.Format("color: {0};", Html(HeaderColor)); }
-			string GroupStyle = "display: block;";
+			string GroupStyle = "";
 			if(!ItemBackColor.IsEmpty){ GroupStyle += String.Format("background-color: {0};", Html(ItemBackColor)); }
 			if(!MenuBorderColor.IsEmpty)
 			{ GroupStyle += String.Format("border-left: 1px solid {0}; border-right: 1px solid {0}; border-bottom: 1px solid {0};", Html(MenuBorderColor)); }
@@ -315,11 +315,14 @@ namespace dorriVia.WebControls
 				}
 				output.Write("<td>{0}</td></tr></table>", group.Label);
 
+				// The container is positioned, so the script measures the arrows' place from it.
 				if(GroupScrollers)
 				{
-					output.Write("<div id=\"{0}_GroupContainer{1}\" style=\"height: {2}px; overflow: hidden;\"><div id=\"{0}_GroupScroller{1}\" style=\"position: relative; top: 0px;\">", id, header, GroupHeight);
+					output.Write("<div id=\"{0}_GroupContainer{1}\" style=\"position: relative; height: {2}px; overflow: hidden;\"><div id=\"{0}_GroupScroller{1}\" style=\"position: relative; top: 0px;\">", id, header, GroupHeight);
 				}
-				output.Write("<table id=\"{0}_Group{1}\" cellpadding=\"0\" cellspacing=\"0\" width=\"100%\" style=\"{2}\">", id, header, GroupStyle);
+				// With SingleExpandedMenu only the first group starts open.
+				output.Write("<table id=\"{0}_Group{1}\" cellpadding=\"0\" cellspacing=\"0\" width=\"100%\" style=\"display: {3};{2}\">",
+					id, header, GroupStyle, SingleExpandedMenu && header > 0 ? "none" : "block");
 				counter += 1;
 
 				// items

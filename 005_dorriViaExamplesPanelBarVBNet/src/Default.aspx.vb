@@ -39,7 +39,7 @@ Public Class _Default
 
     Private isLoaded As Boolean = False
 
-    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Place user code to initialize the page here
         If Me.Page.IsPostBack And IsNumeric(ViewState("CurrentExample")) Then
             LoadExample(CInt(ViewState("CurrentExample")))

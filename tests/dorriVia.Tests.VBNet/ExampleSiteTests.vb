@@ -24,7 +24,12 @@ Public Class ExampleSiteTests
 
     <Fact>
     Public Sub PostBackWithoutClickShowsTheSameExampleAgain()
-        AssertShowsExample(Host.PostBack(Host.PostBack(Host.Fetch("Default.aspx"), "PanelBar", "6"), "", ""), 7)
+        Dim shown As String = Host.PostBack(Host.Fetch("Default.aspx"), "PanelBar", "6")
+        Dim again As String = Host.PostBack(shown, "", "")
+        AssertShowsExample(again, 7)
+        ' The example's bar keeps its id, so its state cookie still applies.
+        Dim barId As String = "var (ctl\d+_\w+) = new drateDexPanelbarClass"
+        Assert.Equal(Regex.Match(shown, barId).Groups(1).Value, Regex.Match(again, barId).Groups(1).Value)
     End Sub
 
     ' Its bars on its menu file with one copy of the script, its files highlighted, its description

@@ -107,5 +107,28 @@ namespace dorriVia.Tests
 			((PanelBarItemControl)group.GroupStructure[0]).Controls.Add(new LiteralControl("<i>inside</i>"));
 			Assert.Matches("id=\"pb_Item1\"[^>]*>(<[^i][^>]*>)*<a [^>]*>A1</a><br><i>inside</i></td></tr></table>", Render(bar));
 		}
+
+		[Fact]
+		public void SingleExpandedMenuRendersOnlyTheFirstGroupOpen()
+		{
+			PanelBar bar = Bar(new string[] {"A", "A1"}, new string[] {"B", "B1"});
+			bar.SingleExpandedMenu = true;
+			string html = Render(bar);
+			Assert.Contains("id=\"pb_Group0\" cellpadding=\"0\" cellspacing=\"0\" width=\"100%\" style=\"display: block;", html);
+			Assert.Contains("id=\"pb_Group2\" cellpadding=\"0\" cellspacing=\"0\" width=\"100%\" style=\"display: none;", html);
+		}
+
+		[Fact]
+		public void GroupScrollersWrapEachGroupInAPositionedContainerWithArrows()
+		{
+			PanelBar bar = Bar(new string[] {"A", "A1", "A2"});
+			bar.GroupScrollers = true;
+			bar.GroupHeight = 60;
+			string html = Render(bar);
+			Assert.Contains("ScrollGroup = function", html);
+			Assert.Contains("<div id=\"pb_GroupContainer0\" style=\"position: relative; height: 60px; overflow: hidden;\"><div id=\"pb_GroupScroller0\"", html);
+			Assert.Contains("</table></div></div><div id=\"pb_ScrollerUp0\"", html);
+			Assert.Contains("onmouseover=\"pb.ScrollGroup(0, -2);\"", html);
+		}
 	}
 }
