@@ -13,15 +13,12 @@ namespace dorriVia.WebControls
 	internal class Common
     {
         /// <summary>
-        /// Write-only and destructive: the first set replaces every "[CONTROL_ID]" in the shared
-        /// static script, so any later set finds no placeholder and changes nothing. Because the
-        /// field is static, the substituted name then holds for every panel bar in the application
-        /// domain, not just the one that set it.
+        /// Write-only: replaces "[CONTROL_ID]" in the shared static script. The script names no
+        /// bar that way, since Initialize's body onload handler calls InitializeScrollers on the
+        /// bar being initialized, so the shared script stays the same for every panel bar.
         /// </summary>
         internal static String JavascriptControlID
         {
-            // The value must be the name of the page-level script variable holding the panel bar
-            // instance, since Initialize's body onload handler calls InitializeScrollers on it.
             set { CoreJavascript = CoreJavascript.Replace("[CONTROL_ID]", value); }
         }
 
@@ -146,6 +143,7 @@ function drateDexPanelbarClass(ClientId,        PanelStructure,      HeaderColor
 	this.GroupScrollers = GroupScrollers;
 	this.GroupHeight = GroupHeight;
 	this.NoCookies = NoCookies;
+	this.GroupPosition = new Array();
 }
 
 /////////////////////////////////////////
@@ -317,7 +315,8 @@ drateDexPanelbarClass.prototype.Initialize = function()
 	}
 	if (this.GroupScrollers)
 	{
-		window.document.body.onload = function() { [CONTROL_ID].InitializeScrollers(CurrentGroup) };
+		var PanelbarObj = this;
+		window.document.body.onload = function() { PanelbarObj.InitializeScrollers(CurrentGroup) };
 	}
 };
 
@@ -389,7 +388,7 @@ drateDexPanelbarClass.prototype.ChangeImage = function(ElementObj, HtmlObj, imag
 			{
 				var LastCellObj = CellsObj.item(CellsObj.length - 1);
 
-				LastCellObj.style.backgroundImage = ""url("" + image.src + "")"";
+				LastCellObj.style.backgroundImage = image ? ""url("" + image.src + "")"" : """";
 			}
 		}
 		else if (ImagesObj.length > 0 && image)
@@ -568,14 +567,15 @@ drateDexPanelbarClass.prototype.GetCookie = function(cName)
         /// <summary>
         /// Scroll script, emitted in addition to the core script; it relies on GetElement and
         /// ClientId from the core class. ScrollGroup moves the scroller's CSS top by 2 pixels every
-        /// 10 ms until it reaches GroupPosition when moving down (-2) or 0 when moving up (2). Any
-        /// other amount stops the timer if one was started. The timer handle is a page-global, so
-        /// at most one scroll runs at a time. InitializeScrollers sets GroupPosition to GroupHeight
-        /// minus the group's rendered height. For example, a height limit of 100 and a group 250
-        /// high give -150, so the content can move up by 150 pixels. The arrows are placed over the
-        /// right edge of the group. The up arrow sits at the scroller's page top, and the down
-        /// arrow at that top plus the height limit minus the arrow's own height. The -101 start
-        /// value stays in place when the group fits and no arrows are placed.
+        /// 10 ms until it reaches the group's GroupPosition when moving down (-2) or 0 when moving
+        /// up (2). Any other amount stops the timer if one was started. The timer handle is a
+        /// page-global, so at most one scroll runs at a time. InitializeScrollers sets the group's
+        /// GroupPosition to GroupHeight minus the group's rendered height. For example, a height
+        /// limit of 100 and a group 250 high give -150, so the content can move up by 150 pixels.
+        /// The arrows are placed over the right edge of the group. The up arrow sits at the
+        /// scroller's page top, and the down arrow at that top plus the height limit minus the
+        /// arrow's own height. The -101 start value stays in place when the group fits and no
+        /// arrows are placed.
         /// </summary>
         internal static String ScrollJavascript =
         @"
@@ -602,7 +602,7 @@ drateDexPanelbarClass.prototype.ScrollGroup = function(GroupIndex, ScrollAmount)
 				ScrollPosition = 0
 			if(ScrollAmount == -2)
 			{
-				if(ScrollPosition > this.GroupPosition)
+				if(ScrollPosition > this.GroupPosition[GroupIndex])
 				{
 					
 					ObjStyle.top = ScrollPosition;
@@ -654,7 +654,7 @@ function GetGrossOffsetTop(Element)
 drateDexPanelbarClass.prototype.InitializeScrollers = function(GroupIndex)
 {
 	var PanelBarGroupHeightLimit = this.GroupHeight;
-	this.GroupPosition = -101;
+	this.GroupPosition[GroupIndex] = -101;
 	this.BlockMovement = 0;
 	
 	var ContainerId = this.ClientId + ""GroupContainer"" + GroupIndex;
@@ -671,7 +671,7 @@ drateDexPanelbarClass.prototype.InitializeScrollers = function(GroupIndex)
 	if (GroupObj.offsetHeight > PanelBarGroupHeightLimit)
 	{
 		
-		this.GroupPosition = PanelBarGroupHeightLimit - GroupObj.offsetHeight;
+		this.GroupPosition[GroupIndex] = PanelBarGroupHeightLimit - GroupObj.offsetHeight;
 		var ScrollArrowUp = this.GetElement(this.ClientId + ""ScrollerUp"" + GroupIndex);
 		var ScrollArrowDown = this.GetElement(this.ClientId + ""ScrollerDown"" + GroupIndex);
 		

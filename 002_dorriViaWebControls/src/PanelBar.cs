@@ -261,7 +261,6 @@ namespace dorriVia.WebControls
 		{
 			if(!NoJavascriptOutput)
 			{
-				// The shared script calls the first bar that writes it from the body's onload.
 				Common.JavascriptControlID = this.ClientID;
 				output.Write("<!-- drateDex PanelBar.NET Pro Core Javascript -->");
 				output.Write(Common.CoreJavascript);

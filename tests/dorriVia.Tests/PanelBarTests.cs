@@ -1,4 +1,6 @@
+using System.Diagnostics;
 using System.IO;
+using System.Net;
 using System.Text.RegularExpressions;
 using System.Web.UI;
 using System.Web.UI.WebControls;
@@ -36,6 +38,26 @@ namespace dorriVia.Tests
 			StringWriter writer = new StringWriter();
 			control.RenderControl(new HtmlTextWriter(writer));
 			return writer.ToString();
+		}
+
+		/// <summary>
+		/// Loads the markup in headless Chromium, runs the actions once the page has loaded and reads
+		/// the expression three seconds later; returns the page's script errors, a bar and that value.
+		/// </summary>
+		private static string Browse(string markup, string actions, string expression)
+		{
+			string file = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName() + ".html");
+			File.WriteAllText(file, "<html><head><script>window.onerror = function(m) { document.title += m; };</script></head><body>" + markup
+				+ "<script>window.addEventListener('load', function() { setTimeout(function() { " + actions + " }, 100); setTimeout(function() { document.title += '|' + (" + expression + "); }, 3000); });</script></body></html>");
+			ProcessStartInfo start = new ProcessStartInfo("chromium", "--headless --no-sandbox --disable-gpu --no-first-run --disable-background-networking --disable-component-update --disable-sync --user-data-dir=" + file + ".profile --virtual-time-budget=10000 --dump-dom file://" + file);
+			start.UseShellExecute = false;
+			start.RedirectStandardOutput = true;
+			using(Process chromium = Process.Start(start))
+			{
+				string dom = chromium.StandardOutput.ReadToEnd();
+				chromium.WaitForExit();
+				return WebUtility.HtmlDecode(Regex.Match(dom, "<title>(.*)</title>").Groups[1].Value);
+			}
 		}
 
 		[Fact]
@@ -129,6 +151,51 @@ namespace dorriVia.Tests
 			Assert.Contains("<div id=\"pb_GroupContainer0\" style=\"position: relative; height: 60px; overflow: hidden;\"><div id=\"pb_GroupScroller0\"", html);
 			Assert.Contains("</table></div></div><div id=\"pb_ScrollerUp0\"", html);
 			Assert.Contains("onmouseover=\"pb.ScrollGroup(0, -2);\"", html);
+		}
+
+		[Fact]
+		public void BarWithoutItsOwnScriptPlacesItsScrollersAtLoad()
+		{
+			PanelBar menu = Bar(new string[] {"M", "M1"});
+			PanelBar bar = new PanelBar();
+			bar.ID = "ex";
+			bar.NoJavascriptOutput = true;
+			bar.GroupScrollers = true;
+			bar.GroupHeight = 20;
+			menu.Page.Controls.Add(bar);
+			PanelBarGroupControl group = new PanelBarGroupControl();
+			group.Label = "G";
+			for(int i = 0; i < 5; i++)
+			{
+				PanelBarItemControl item = new PanelBarItemControl();
+				item.Label = "I" + i;
+				group.GroupStructure.Add(item);
+			}
+			bar.MenuStructure.Add(group);
+			Assert.Matches(@"^\|\d+px$", Browse(Render(menu) + Render(bar), "", "ex.GetElement('ex_ScrollerDown0').style.top"));
+		}
+
+		[Fact]
+		public void EachExpandedGroupScrollsToItsOwnEnd()
+		{
+			PanelBar bar = Bar(new string[] {"A", "A1", "A2", "A3"}, new string[] {"B", "B1", "B2", "B3", "B4", "B5", "B6", "B7", "B8"});
+			bar.GroupScrollers = true;
+			bar.GroupHeight = 20;
+			// Group B is opened again, then group A's down arrow is hovered until it stops.
+			string stop = Browse(Render(bar), "pb.onClick(4); pb.onClick(4); pb.ScrollGroup(0, -2);",
+				"parseInt(pb.GetElement('pb_GroupScroller0').style.top) - (20 - pb.GetElement('pb_Group0').offsetHeight)");
+			Assert.Contains(stop, new string[] {"|1", "|2"});
+		}
+
+		[Fact]
+		public void BackgroundItemWithOnlyAnOverImageStartsAndShowsItOnHover()
+		{
+			PanelBar bar = Bar(new string[] {"A", "A1"});
+			PanelBarItemControl item = (PanelBarItemControl)((PanelBarGroupControl)bar.MenuStructure[0]).GroupStructure[0];
+			item.ImagePosition = "Background";
+			item.ImageOver = "over.gif";
+			Assert.Matches("^\\|url\\(\"file:.*/over\\.gif\"\\)$", Browse(Render(bar), "pb.onOver(pb.GetElement('pb_Item1'), 1);",
+				"pb.GetElement('pb_Item1').getElementsByTagName('TD')[0].style.backgroundImage"));
 		}
 	}
 }
