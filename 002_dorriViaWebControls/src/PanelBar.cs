@@ -224,7 +224,7 @@ namespace dorriVia.WebControls
 			// otherwise we assume it is url of xml file
 			else
 			{
-				MenuSource.ReadXml(new WebClient().OpenRead(SourceXML));
+				using(Stream stream = new WebClient().OpenRead(SourceXML)){ MenuSource.ReadXml(stream); }
 			}
 
 			MenuStructure.Clear();
