@@ -96,6 +96,7 @@ Public Class _Default
         'Load the Description (Example.txt)
         objReader = System.IO.File.OpenText(Server.MapPath(String.Format("~/Examples/{0}", num)) & "/Example.txt")
         ltrDescription.Text = objReader.ReadToEnd()
+        objReader.Close()
 
         'Load used images
         Dim dtImages As DataTable = New DataTable("UsedImages")
@@ -108,11 +109,9 @@ Public Class _Default
             ' "/7/" starts at position 20, pos is 23 and Mid returns the name alone.
             pos = InStr(str, Path.DirectorySeparatorChar & CStr(num) & Path.DirectorySeparatorChar) + (Len(num.ToString) + 2)
             dtImages.Rows.Add(New Object() {"Images/" & CStr(num) & "/" & Mid(str, pos), Mid(str, pos)})
-            ' Binding runs once per file, so an empty folder leaves the list unbound and as it
-            ' was.
-            dlImages.DataSource = dtImages
-            dlImages.DataBind()
         Next
+        dlImages.DataSource = dtImages
+        dlImages.DataBind()
         isLoaded = True
 
         ' Read back by Page_Load on the next postback.
