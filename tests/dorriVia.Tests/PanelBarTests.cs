@@ -157,21 +157,11 @@ namespace dorriVia.Tests
 		public void BarWithoutItsOwnScriptPlacesItsScrollersAtLoad()
 		{
 			PanelBar menu = Bar(new string[] {"M", "M1"});
-			PanelBar bar = new PanelBar();
+			PanelBar bar = Bar(new string[] {"G", "I0", "I1", "I2", "I3", "I4"});
 			bar.ID = "ex";
 			bar.NoJavascriptOutput = true;
 			bar.GroupScrollers = true;
 			bar.GroupHeight = 20;
-			menu.Page.Controls.Add(bar);
-			PanelBarGroupControl group = new PanelBarGroupControl();
-			group.Label = "G";
-			for(int i = 0; i < 5; i++)
-			{
-				PanelBarItemControl item = new PanelBarItemControl();
-				item.Label = "I" + i;
-				group.GroupStructure.Add(item);
-			}
-			bar.MenuStructure.Add(group);
 			Assert.Matches(@"^\|\d+px$", Browse(Render(menu) + Render(bar), "", "ex.GetElement('ex_ScrollerDown0').style.top"));
 		}
 
