@@ -15,11 +15,11 @@ Public NotInheritable Class SiteHost
         Dim port As Integer = CType(listener.LocalEndpoint, IPEndPoint).Port
         listener.Stop()
         BaseUrl = "http://127.0.0.1:" & port & "/"
-        Dim start As New ProcessStartInfo("bash", "run-site 005_dorriViaExamplesPanelBarVBNet/src " & port)
+        Dim start As New ProcessStartInfo("bash", "run-site src/dorriVia.Examples.PanelBar.VBNet " & port)
         start.WorkingDirectory = Folder
         start.UseShellExecute = False
         Server = Process.Start(start)
-        Folder = Path.Combine(Folder, "005_dorriViaExamplesPanelBarVBNet", "src")
+        Folder = Path.Combine(Folder, "src", "dorriVia.Examples.PanelBar.VBNet")
         For i As Integer = 1 To 120
             Try
                 Fetch("Default.aspx")

@@ -6,7 +6,7 @@ namespace dorriVia.Tests
 {
 	public sealed class CSharpSite : IDisposable
 	{
-		public readonly SiteHost Host = new SiteHost("001_dorriViaExamplesPanelBarCSharp/src");
+		public readonly SiteHost Host = new SiteHost("src/dorriVia.Examples.PanelBar.CSharp");
 
 		public void Dispose()
 		{

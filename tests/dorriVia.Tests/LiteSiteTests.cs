@@ -6,7 +6,7 @@ namespace dorriVia.Tests
 {
 	public sealed class LiteSite : IDisposable
 	{
-		public readonly SiteHost Host = new SiteHost("004_dorriViaWebSitesPanelBarExamples/src");
+		public readonly SiteHost Host = new SiteHost("src/dorriVia.WebSites.PanelBar.Examples.Lite");
 
 		public void Dispose()
 		{
