@@ -54,7 +54,7 @@
 	<h3>Example.xml</h3>
 	<asp:Literal id="ltrXML" runat="server" />
 	<h3>Example.ascx.cs</h3>
-	<asp:Literal id="ltrCSS" runat="server" />
+	<asp:Literal id="ltrCodeBehind" runat="server" />
 </td></tr></table>
 </form>
 </body>

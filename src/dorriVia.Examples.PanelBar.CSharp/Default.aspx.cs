@@ -13,7 +13,7 @@ namespace dorriVia.Examples.PanelBar.CSharp {
 		protected System.Web.UI.WebControls.Literal ltrDescription;
 		protected System.Web.UI.WebControls.Literal ltrASCX;
 		protected System.Web.UI.WebControls.Literal ltrXML;
-		protected System.Web.UI.WebControls.Literal ltrCSS;
+		protected System.Web.UI.WebControls.Literal ltrCodeBehind;
 		protected dorriVia.WebControls.PanelBar PanelBar;
 		protected System.Web.UI.WebControls.DataList dlImages;
 
@@ -85,7 +85,7 @@ namespace dorriVia.Examples.PanelBar.CSharp {
 				string						formattedCSharp			= formatterCSharp.FormatCode(textReader.ReadToEnd());
 				textReader.Close();
 
-				this.ltrCSS.Text									= formattedCSharp;
+				this.ltrCodeBehind.Text								= formattedCSharp;
 
 				textReader											= System.IO.File.OpenText(this.Server.MapPath(String.Format("~/Examples/{0}", num)) + "/Example.txt");
 

@@ -49,7 +49,7 @@
 					<h3>Example.xml</h3>
 					<asp:Literal id="ltrXML" runat="server" />
 					<h3>Example.ascx.vb</h3>
-					<asp:Literal id="ltrCSS" runat="server" />
+					<asp:Literal id="ltrCodeBehind" runat="server" />
 					<h3>Images used</h3>
 					<asp:DataList id="dlImages" runat="server" RepeatColumns="4" CellPadding="4">
 						<ItemTemplate>

@@ -21,7 +21,7 @@ Public Class _Default
     Protected WithEvents dlImages As System.Web.UI.WebControls.DataList
     Protected WithEvents ltrASCX As System.Web.UI.WebControls.Literal
     Protected WithEvents ltrXML As System.Web.UI.WebControls.Literal
-    Protected WithEvents ltrCSS As System.Web.UI.WebControls.Literal
+    Protected WithEvents ltrCodeBehind As System.Web.UI.WebControls.Literal
     Protected WithEvents PanelBar As dorriVia.WebControls.PanelBar
 
     'NOTE: The following placeholder declaration is required by the Web Form Designer.
@@ -68,18 +68,18 @@ Public Class _Default
         'Load files syntax highlight
         'ASCX Control Example.ascx
         Dim objReader As TextReader
-        Dim strHTML As String, strCSS As String, strFile As String
+        Dim strHTML As String, strCodeBehind As String, strFile As String
         objReader = System.IO.File.OpenText(Server.MapPath(String.Format("~/Examples/{0}", num)) & "/Example.ascx")
         ' This HTML formatter is reused below for the XML file.
         Dim formatter As New dorriVia.WebCode.Formatter.HtmlFormat()
         formatter.Alternate = True
-        strHTML = formatter.FormatCode((objReader.ReadToEnd()))
+        strHTML = formatter.FormatCode(objReader.ReadToEnd())
         objReader.Close()
         ltrASCX.Text = strHTML
 
         'Example Data Xml File
         objReader = System.IO.File.OpenText(Server.MapPath(String.Format("~/Examples/{0}", num)) & "/Example.xml")
-        strFile = formatter.FormatCode((objReader.ReadToEnd()))
+        strFile = formatter.FormatCode(objReader.ReadToEnd())
         objReader.Close()
         ltrXML.Text = strFile
 
@@ -88,10 +88,9 @@ Public Class _Default
         objReader = System.IO.File.OpenText(Server.MapPath(String.Format("~/Examples/{0}", num)) & "/Example.ascx.vb")
         Dim VBFormatter As New dorriVia.WebCode.Formatter.VisualBasicFormat()
         VBFormatter.Alternate = True
-        ' Despite its name, this holds the highlighted code-behind, which is shown in ltrCSS.
-        strCSS = VBFormatter.FormatCode((objReader.ReadToEnd()))
+        strCodeBehind = VBFormatter.FormatCode(objReader.ReadToEnd())
         objReader.Close()
-        ltrCSS.Text = strCSS
+        ltrCodeBehind.Text = strCodeBehind
 
         'Load the Description (Example.txt)
         objReader = System.IO.File.OpenText(Server.MapPath(String.Format("~/Examples/{0}", num)) & "/Example.txt")
