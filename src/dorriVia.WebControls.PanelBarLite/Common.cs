@@ -1,7 +1,7 @@
 namespace dorriVia.WebControls {
     using System;
     using System.Drawing;
-    using System.Drawing .Design ;
+    using System.Drawing.Design;
     using System.Resources;
     using System.Web;
     using System.Web.UI;

@@ -490,8 +490,7 @@ namespace dorriVia.WebControls
 			Container.Height = Height;
 			if(!BackColor.IsEmpty){Container.BackColor = BackColor;}
 			if(!BorderColor.IsEmpty){Container.BorderColor = BorderColor;}
-			// BorderStyle 0 is NotSet, so the table keeps its default style unless one is chosen.
-			if(BorderStyle > 0){Container.BorderStyle = BorderStyle;}
+			if(BorderStyle != BorderStyle.NotSet){Container.BorderStyle = BorderStyle;}
 			if(!BorderWidth.IsEmpty){Container.BorderWidth = BorderWidth;}
 			else if(!BorderColor.IsEmpty){Container.BorderWidth = Unit.Pixel(1);}
 			if(CssClass != null && CssClass != ""){Container.CssClass = CssClass;}
@@ -542,7 +541,7 @@ namespace dorriVia.WebControls
 				THeader.Attributes.Add("onclick", String.Format("return {0}.onClick({1});", this.ClientID, counter));
  
 				if(!HeaderBorderColor.IsEmpty){THeader.BorderColor = HeaderBorderColor;}
-				if(HeaderBorderStyle > 0){THeader.BorderStyle = HeaderBorderStyle;}
+				if(HeaderBorderStyle != BorderStyle.NotSet){THeader.BorderStyle = HeaderBorderStyle;}
 				if(!HeaderBorderWidth.IsEmpty){THeader.BorderWidth = HeaderBorderWidth;}
 				else if(!HeaderBorderColor.IsEmpty){THeader.BorderWidth = Unit.Pixel(1);}
 
